@@ -45,7 +45,7 @@ Public Class VbDisplayForm
         ' Stopping first keeps later ticks from re-entering while a read or a message box is
         ' pending. Any error return below leaves polling stopped for good.
         Timer1.Stop()
-        Dim Xch As SrVbUsbXchBin.BinLayout
+        Dim Xch As UsbExchangeBin.BinLayout
         Dim ReadBytes As Integer
         Dim Ok As Integer
 

@@ -1,0 +1,8 @@
+#!/bin/sh
+# Builds both programs and the stand-ins into bin/, then runs the tests under Xvfb.
+set -e
+cd "$(dirname "$0")"
+mkdir -p bin
+gcc -shared -fPIC -o bin/libkernel32.so stubs/kernel32/kernel32.c
+dotnet build VbPipes.slnx
+LD_LIBRARY_PATH="$PWD/bin" timeout 900 xvfb-run -a dotnet test VbPipes.slnx --no-build
