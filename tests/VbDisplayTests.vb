@@ -2,6 +2,8 @@ Public Class VbDisplayTests
 
     <Fact>
     Public Sub ShowsTheRecordAndStopClosesThePipe()
+        ' Record comes first: it opens the tests' own report, so the form's report, opened next, takes
+        ' the lines that Stop writes.
         Dim Sent As BinLayout = Record(7, 1234, 0, 5, 99999, 1, 2, 3, 2147483647)
         Dim Upstream As Task(Of Integer) = Task.Run(Function() VbCustomOpenOutputPipe("\\.\pipe\SrPipeVbDisplay"))
         Dim Display As New VbDisplay.VbDisplayForm()
