@@ -241,7 +241,7 @@ Public Module VbCustomPipeLib
         Ready = 0
         ' Only the byte count is used; the peeked bytes land in a throwaway record. Ready becomes
         ' 1 only when a whole record is waiting.
-        PeekNamedPipe(hInputPipe, New UsbExchangeBin.BinLayout, 176, CInt(System.IntPtr.Zero), _
+        PeekNamedPipe(hInputPipe, New UsbExchangeBin.BinLayout, NSIZE_BINDATA, CInt(System.IntPtr.Zero), _
                       BytesAvailable, CInt(System.IntPtr.Zero))
         ' Success is read from LastDllError rather than the return value; a Declare function
         ' records the last Win32 error of each call.
@@ -250,7 +250,7 @@ Public Module VbCustomPipeLib
             VbCustomPipeError(lastDllError, "Peek")
             Return 0
         End If
-        If BytesAvailable < 176 Then
+        If BytesAvailable < NSIZE_BINDATA Then
             Ready = 0
         Else
             Ready = 1
@@ -266,8 +266,8 @@ Public Module VbCustomPipeLib
         Dim lastDllError As Integer
 
         ' Loop until Peek returns a data available condition
-        While BytesAvailable < 176
-            PeekNamedPipe(hInputPipe, Pt, 176, CInt(System.IntPtr.Zero), BytesAvailable, CInt(System.IntPtr.Zero))
+        While BytesAvailable < NSIZE_BINDATA
+            PeekNamedPipe(hInputPipe, Pt, NSIZE_BINDATA, CInt(System.IntPtr.Zero), BytesAvailable, CInt(System.IntPtr.Zero))
             lastDllError = Microsoft.VisualBasic.Err.LastDllError
             If lastDllError <> ERROR_SUCCESS Then
                 VbCustomPipeError(lastDllError, "Peek to read")
@@ -275,7 +275,7 @@ Public Module VbCustomPipeLib
             End If
         End While
         ' Read data from pipe
-        VbCustomReadInputPipe = ReadFile(hInputPipe, Pt, 176, PayloadLength, System.IntPtr.Zero)
+        VbCustomReadInputPipe = ReadFile(hInputPipe, Pt, NSIZE_BINDATA, PayloadLength, System.IntPtr.Zero)
         lastDllError = Microsoft.VisualBasic.Err.LastDllError
         If lastDllError <> ERROR_SUCCESS Then
             VbCustomPipeError(lastDllError, "Read")
@@ -284,7 +284,7 @@ Public Module VbCustomPipeLib
         End If
         ' A record with any other Id ends processing the same way as end of input; there is no
         ' skip to the next record.
-        If Pt.Id = 826430035 Then ' Id set corrected by input pipe reader
+        If Pt.Id = BIN_ID Then
             Return 1
         Else
             VbCustomReportPrint("Invalid BIN structure read" & Microsoft.VisualBasic.vbCrLf)
@@ -354,7 +354,7 @@ Public Module VbCustomPipeLib
             Return 1
         End If
 
-        VbCustomWriteOutputPipe = WriteFile(hOutputPipe, Pt, 176, WriteLength, System.IntPtr.Zero)
+        VbCustomWriteOutputPipe = WriteFile(hOutputPipe, Pt, NSIZE_BINDATA, WriteLength, System.IntPtr.Zero)
         lastDllError = Microsoft.VisualBasic.Err.LastDllError
         If lastDllError <> ERROR_SUCCESS Then
             VbCustomPipeError(lastDllError, "Write")
