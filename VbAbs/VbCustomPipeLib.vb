@@ -223,7 +223,7 @@ Public Module VbCustomPipeLib
             Result = CreateFile(InputPipeName, AccessModes, ShareModes, _
                                 System.IntPtr.Zero, OPEN_EXISTING, _
                                 FILE_ATTRIBUTE_NORMAL, System.IntPtr.Zero)
-            If Result <> -1 Then Exit While
+            If Result <> INVALID_HANDLE_VALUE Then Exit While
             VbCustomSleep(500)
         End While
         ' Input pipe is open
@@ -308,7 +308,7 @@ Public Module VbCustomPipeLib
         ' as a sink that drops records.
         If OutputPipeName = "\\.\pipe\SrPipeNULL" Then
             VbCustomReportPrint("Null output pipe requested, so no open needed" & vbCrLf)
-            VbCustomOpenOutputPipe = -1
+            VbCustomOpenOutputPipe = INVALID_HANDLE_VALUE
             Exit Function
         End If
 
@@ -319,7 +319,7 @@ Public Module VbCustomPipeLib
             PIPE_TYPE_BYTE Or PIPE_READMODE_BYTE Or PIPE_WAIT, 1, _
             SR_PIPE_SIZE, SR_PIPE_SIZE, SR_PIPE_TOTAL_WAIT, System.IntPtr.Zero)
         ' CreateNamedPipe returns -1 on failure; the process then exits with code 1.
-        If NpHandle = -1 Then
+        If NpHandle = INVALID_HANDLE_VALUE Then
             VbCustomErrorExit("Failed to open output pipe")
         End If
 
@@ -350,7 +350,7 @@ Public Module VbCustomPipeLib
         Dim lastDllError As Integer
         ' With the null pipe the record is dropped but success is returned, so the caller's loop
         ' keeps running.
-        If hOutputPipe = -1 Then
+        If hOutputPipe = INVALID_HANDLE_VALUE Then
             Return 1
         End If
 
@@ -366,7 +366,7 @@ Public Module VbCustomPipeLib
 
     Public Function VbCustomCloseOutputPipe(ByVal hOutputPipe As Integer) As Integer
 
-        If hOutputPipe = -1 Then
+        If hOutputPipe = INVALID_HANDLE_VALUE Then
             VbCustomReportPrint("Null output pipe requested, so no close needed" & vbCrLf)
             VbCustomCloseOutputPipe = 1
             Exit Function

@@ -23,7 +23,7 @@ Public Class VbDisplayForm
         PipeNamePath = "\\.\pipe\SrPipeVbDisplay"
         hPipeInput = VbCustomPipeLib.VbCustomOpenInputPipe(PipeNamePath)
         ' On failure the timer is never started, so the labels keep their design-time text.
-        If hPipeInput = -1 Then
+        If hPipeInput = INVALID_HANDLE_VALUE Then
             VbCustomPipeLib.VbCustomReportPrint("Pipe Open Error number " & Err.LastDllError & vbCrLf)
             MessageBox.Show("Pipe Open Error number " & Err.LastDllError)
             Return
