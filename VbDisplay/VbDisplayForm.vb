@@ -46,10 +46,10 @@ Public Class VbDisplayForm
         ' pending. Any error return below leaves polling stopped for good.
         Timer1.Stop()
         Dim Xch As UsbExchangeBin.BinLayout
-        Dim ReadBytes As Integer
+        Dim Ready As Integer
         Dim Ok As Integer
 
-        Ok = VbCustomPipeLib.VbCustomPeekInputPipe(hPipeInput, ReadBytes)
+        Ok = VbCustomPipeLib.VbCustomPeekInputPipe(hPipeInput, Ready)
         If Ok = 0 Then          ' something's wrong
             If Err.LastDllError = 233 Then
                 MessageBox.Show("Pipe peek failed, other end closed, err= " & Err.LastDllError)
@@ -59,9 +59,9 @@ Public Class VbDisplayForm
             Return
         End If
 
-        ' Reads only when the peek count is exactly 1; any other count skips the read and waits
-        ' for the next tick.
-        If ReadBytes = 1 Then
+        ' Reads only when the peek finds a whole record waiting; otherwise the read is skipped until
+        ' the next tick.
+        If Ready = 1 Then
             Ok = VbCustomPipeLib.VbCustomReadInputPipe(hPipeInput, Xch)
             If Ok = 0 Then
                 If Err.LastDllError = 233 Then
