@@ -56,7 +56,6 @@ Public Function Main(ByVal cmdArgs() As String) As Integer
 
     VbCustomReportPrint(ProgramName & " ending" & vbCrLf)
 
-    Main = 0
-    Return Main
+    Return 0
 End Function
 End Module
